@@ -163,6 +163,10 @@ Public Class mFrmKIKAMF_OUT
 
         gintIni会社 = CInt(gobjCommDB.Xml初期設定.Xml会社)
         gintIni店舗 = CInt(gobjCommDB.Xml初期設定.Xml店舗)
+        gstrIniCSV_WRITE_PATH = gobjCommDB.Xml初期設定.XmlCSV_WRITE_PATH
+        gstrIniCSV_WRITE_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_WRITE_PATHLast
+        gintIniCSV_WRITE_Last = gobjCommDB.Xml初期設定.XmlCSV_WRITE_Last
+        gstrIniPDF_PATH = gobjCommDB.Xml初期設定.XmlPDF_PATH
 
         '引数が０なら開始ルーチンから呼ばれている（使用者が入力）
         If Me.mlngInTanto = 0 Then
@@ -1271,7 +1275,7 @@ Public Class mFrmKIKAMF_OUT
         dbrwTENPONM = gdtbTENPO.Rows(cboinPnl1_F.SelectedIndex)
 
         txtinPnl1_F.Text = Format(CLng(dbrwTENPONM("CD")), "####0")
-        lblinPnl1_F.Text = dbrwTENPONM("NM").ToString
+        lblinPnl1_F.Text = dbrwTENPONM("CDNM").ToString
 
         txtinPnl1_T.Focus()
 
@@ -1331,7 +1335,7 @@ Public Class mFrmKIKAMF_OUT
         dbrwTENPONM = gdtbTENPO.Rows(cboinPnl1_T.SelectedIndex)
 
         txtinPnl1_T.Text = Format(CLng(dbrwTENPONM("CD")), "####0")
-        lblinPnl1_T.Text = dbrwTENPONM("NM").ToString
+        lblinPnl1_T.Text = dbrwTENPONM("CDNM").ToString
 
 
     End Sub
@@ -1456,6 +1460,7 @@ Public Class mFrmKIKAMF_OUT
             '企画
             .mintKaisya = gintIni会社
             .mintTenpo = txtinPnl1_F.Text
+            .fncSQL_DataTable_DataGridIndex_Get(gdtbKIKAKCD)
         End With
 
 
@@ -1482,7 +1487,7 @@ Public Class mFrmKIKAMF_OUT
         dbrwKIKAKCDNM = gdtbKIKAKCD.Rows(cboinPnl2_F.SelectedIndex)
 
         txtinPnl2_F.Text = Format(CLng(dbrwKIKAKCDNM("KIKAKCD")), "###0")
-        lblinPnl2_F.Text = dbrwKIKAKCDNM("NM").ToString
+        lblinPnl2_F.Text = dbrwKIKAKCDNM("CDNM").ToString
 
         txtinPnl2_T.Focus()
 
@@ -1538,7 +1543,7 @@ Public Class mFrmKIKAMF_OUT
         dbrwKIKAKCDNM = gdtbKIKAKCD.Rows(cboinPnl2_T.SelectedIndex)
 
         txtinPnl2_T.Text = Format(CLng(dbrwKIKAKCDNM("KIKAKCD")), "###0")
-        lblinPnl2_T.Text = dbrwKIKAKCDNM("NM").ToString
+        lblinPnl2_T.Text = dbrwKIKAKCDNM("CDNM").ToString
 
     End Sub
     Private Sub cboinPnl2_T_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl2_T.DropDown
