@@ -92,13 +92,12 @@ Namespace Global.clsCommDB
             Return True
         End Function
 
-        ''' <summary>SQL の結果を表に読み込む（エラーは表示してログに残し False）</summary>
-        Public Function pfcSQL_Fill(ByVal cmd As OracleCommand, ByVal dtb As DataTable) As Boolean
+        ''' <summary>SQL の結果を表に読み込む（エラーは表示して False）</summary>
+        Public Shared Function pfcSQL_Fill(ByVal cmd As OracleCommand, ByVal dtb As DataTable) As Boolean
             Try
                 Call New OracleDataAdapter(cmd).Fill(dtb)
                 Return True
             Catch ex As Exception
-                psbログ出力(ex.Message)
                 MsgBox("データベースの読込みでエラーが発生しました。" & vbNewLine & ex.Message, MsgBoxStyle.Critical)
                 Return False
             End Try

@@ -15,7 +15,7 @@ Namespace Global.clsKIKAMF
         ''' <summary>画面の SQL で一覧を mDBTable に読み込む</summary>
         Public Function fncSQL_DataTable_EXEC(ByVal strSQL As String) As Boolean
             mDBTable = New DataTable
-            Return mobjcommDB.pfcSQL_Fill(New OracleCommand(strSQL, mcnnMate), mDBTable)
+            Return clsCommDB.clsCommDB.pfcSQL_Fill(New OracleCommand(strSQL, mcnnMate), mDBTable)
         End Function
 
         ''' <summary>1 店舗の企画一覧（KIKAKCD, CDNM）をコード順に表へ読み込む（読み直しは入れ替え）</summary>
@@ -24,7 +24,7 @@ Namespace Global.clsKIKAMF
             cmd.Parameters.Add("KAISYA", mintKaisya)
             cmd.Parameters.Add("TENPO", mintTenpo)
             dtbKIKAKCD.Clear()
-            Return mobjcommDB.pfcSQL_Fill(cmd, dtbKIKAKCD)
+            Return clsCommDB.clsCommDB.pfcSQL_Fill(cmd, dtbKIKAKCD)
         End Function
     End Class
 

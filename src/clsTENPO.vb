@@ -17,7 +17,7 @@ Namespace Global.clsTENPO
             Dim cmd As New OracleCommand("SELECT CD, NM AS CDNM FROM TENPO WHERE KAISYA = :KAISYA ORDER BY CD", mcnnMate)
             cmd.Parameters.Add("KAISYA", mintKAISYA)
             dtbTENPO.Clear()
-            Return mobjcommDB.pfcSQL_Fill(cmd, dtbTENPO)
+            Return clsCommDB.clsCommDB.pfcSQL_Fill(cmd, dtbTENPO)
         End Function
 
         ''' <summary>mintCD の店舗名を mstrTENPO_Name に（無ければ空）</summary>
@@ -27,7 +27,7 @@ Namespace Global.clsTENPO
             cmd.Parameters.Add("KAISYA", mintKAISYA)
             cmd.Parameters.Add("CD", mintCD)
             mstrTENPO_Name = ""
-            If mobjcommDB.pfcSQL_Fill(cmd, dtb) = False OrElse dtb.Rows.Count = 0 Then Return False
+            If clsCommDB.clsCommDB.pfcSQL_Fill(cmd, dtb) = False OrElse dtb.Rows.Count = 0 Then Return False
             mstrTENPO_Name = CStr(dtb.Rows(0)("NM"))
             Return True
         End Function

@@ -135,7 +135,9 @@ Public Class mFrmKIKAMF_OUT
 
         If gobjCommDB.pfc共通開始(Nothing) = False Then
             MsgBox("プログラム開始できませんでした。強制終了いたします。", MsgBoxStyle.OkOnly)
-            ' Load ends here after the message, and none of the setup in mfrm_load_sub runs.
+            ' Load ends here after the message and the form closes, so none of the setup in
+            ' mfrm_load_sub runs.
+            Me.Close()
             Exit Sub
         End If
         ' A connection the caller has already opened is reused. Otherwise this form opens its own
@@ -143,6 +145,7 @@ Public Class mFrmKIKAMF_OUT
         If Me.mcnnMate.State = ConnectionState.Closed Then
             If gobjCommDB.pfcDBOpen() = False Then
                 MsgBox("データベースに接続できませんでした。強制終了いたします。", MsgBoxStyle.OkOnly)
+                Me.Close()
                 Exit Sub
             End If
         Else
