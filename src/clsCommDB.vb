@@ -41,15 +41,15 @@ Namespace Global.clsCommDB
 
         ''' <summary>共通開始：初期設定を読む（読めなければ False）</summary>
         Public Function pfc共通開始(ByVal objPara As Object) As Boolean
+            mblnIni読込 = False
             Try
                 Using sr As New StreamReader(Path.Combine(mstrPATH, mcstrIniFile))
                     Xml初期設定 = CType(New XmlSerializer(GetType(cls初期設定)).Deserialize(sr), cls初期設定)
                 End Using
                 mblnIni読込 = True
-                Return True
             Catch ex As Exception
-                Return False
             End Try
+            Return mblnIni読込
         End Function
 
         ''' <summary>共通終了：読んだ初期設定を書き戻す</summary>
