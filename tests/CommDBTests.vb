@@ -19,6 +19,7 @@ Public Class CommDBTests
         Assert.EndsWith(",mFrmKIKAMF_OUT,企画マスターcsv出力 ,担当者 : 000000000123", File.ReadAllLines(Path.Combine(gstrDir, "KIKAMF_OUT.log")).Last)
         Assert.Equal("ＣＳＶ書出し終了しました。", frm.CntFP.mcntFPstrMsg)
         frm.Close()
+        gstrIniCSV_WRITE_PATHLast = Nothing    '新しいプロセスと同じく
 
         '次の開始：前回フォルダが初期設定に残り、切替 1 ならダイアログはそこで開く
         frm = fncOpen()
