@@ -39,7 +39,6 @@ Public Class ActiveReport
             sec.mdocParent = Document
             For Each xCtl As XElement In xSec.Elements
                 Dim ctl As ARControl = CType(Activator.CreateInstance(Type.GetType(GetType(Section).Namespace & "." & xCtl.Name.LocalName)), ARControl)
-                ctl.Name = xCtl.@Name
                 ctl.Text = If(xCtl.@Text, "")
                 ctl.DataField = If(xCtl.@DataField, "")
                 ctl.Summary = xCtl.@Summary
@@ -152,7 +151,6 @@ End Class
 
 ''' <summary>コントロール（位置はセクション内、単位 1/100 インチ）</summary>
 Public MustInherit Class ARControl
-    Public Property Name As String
     Public Property Text As String
     Public Property DataField As String
     Friend Left, Top, Width, Height, FontSize As Single
