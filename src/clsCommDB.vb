@@ -39,7 +39,7 @@ Namespace Global.clsCommDB
             Public XmlPDF_PATH As String
         End Class
 
-        ''' <summary>共通開始：初期設定を読む（読めなければ False）</summary>
+        ''' <summary>共通開始：初期設定を読む（読めなければ False、objPara は呼出元の引数で未使用）</summary>
         Public Function pfc共通開始(ByVal objPara As Object) As Boolean
             mblnIni読込 = False
             Try

@@ -21,7 +21,7 @@ Public Class ActiveReport
     Public ReadOnly Property Sections As New Dictionary(Of String, Section)
     Public ReadOnly Property Fields As New FieldCollection
     Public ReadOnly Property Document As New Document
-    Private msngMargin As Single
+    Friend Margin As Single
 
     ''' <summary>埋め込みリソースのレイアウトを読み込み、セクションとコントロールを作る</summary>
     Public Sub LoadLayout(ByVal typReport As Type, ByVal strResource As String)
@@ -31,7 +31,7 @@ Public Class ActiveReport
         End Using
         Document.PageWidth = CSng(xRoot.@PageWidth)
         Document.PageHeight = CSng(xRoot.@PageHeight)
-        msngMargin = CSng(xRoot.@Margin)
+        Margin = CSng(xRoot.@Margin)
 
         For Each xSec As XElement In xRoot.Elements
             Dim sec As Section = CType(Activator.CreateInstance(Type.GetType(GetType(Section).Namespace & "." & xSec.Name.LocalName)), Section)
@@ -60,7 +60,7 @@ Public Class ActiveReport
         Dim secHead As Section = Sections.Values.OfType(Of PageHeader).First
         Dim secDetail As Section = Sections.Values.OfType(Of Detail).First
         Dim secFoot As Section = Sections.Values.OfType(Of PageFooter).First
-        Dim sngBottom As Single = Document.PageHeight - msngMargin - secFoot.Height
+        Dim sngBottom As Single = Document.PageHeight - Margin - secFoot.Height
         Dim pag As Page = Nothing
         Dim sngY As Single
 
@@ -72,7 +72,7 @@ Public Class ActiveReport
             If pag Is Nothing OrElse sngY + secDetail.Height > sngBottom Then
                 pag = New Page
                 Document.Pages.Add(pag)
-                sngY = msngMargin + secHead.Height
+                sngY = Margin + secHead.Height
             End If
             secDetail.subPrint(Me, pag, sngY)
             sngY += secDetail.Height
@@ -85,16 +85,10 @@ Public Class ActiveReport
                 If ctl.Summary = "PageNumber" Then ctl.Text = intPage.ToString
                 If ctl.Summary = "PageCount" Then ctl.Text = Document.Pages.Count.ToString
             Next
-            secHead.subPrint(Me, Document.Pages(intPage - 1), msngMargin)
+            secHead.subPrint(Me, Document.Pages(intPage - 1), Margin)
             secFoot.subPrint(Me, Document.Pages(intPage - 1), sngBottom)
         Next
     End Sub
-
-    Friend ReadOnly Property Margin As Single
-        Get
-            Return msngMargin
-        End Get
-    End Property
 End Class
 
 ''' <summary>フィールド（名前で引く）</summary>
