@@ -323,6 +323,8 @@ Public Class mFrmKIKAMF_OUT
     '  F-KEY 設定
     '********************************************************
     Private Sub mfrm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        ' Shown can still follow a Close in Load; a form closed at start does no search.
+        If Me.IsDisposed Then Exit Sub
         'ファンクションキー表記
 
         CntFP.mcntFP_Init()
@@ -504,17 +506,17 @@ Public Class mFrmKIKAMF_OUT
         If txtinPnl2_F.Text = Nothing Then
             txtinPnl2_F.Text = "0"
         End If
-        mintTENPO_F = CInt(txtinPnl1_F.Text)
-        mintTENPO_T = CInt(txtinPnl1_T.Text)
+        mintTENPO_F = CInt(Val(txtinPnl1_F.Text))
+        mintTENPO_T = CInt(Val(txtinPnl1_T.Text))
 
-        mintKIKAKCD_F = CInt(txtinPnl2_F.Text)
-        mintKIKAKCD_T = CInt(txtinPnl2_T.Text)
+        mintKIKAKCD_F = CInt(Val(txtinPnl2_F.Text))
+        mintKIKAKCD_T = CInt(Val(txtinPnl2_T.Text))
 
         ' Slashes are removed and the digits read as one integer, so "1234/56/78" becomes
         ' 12345678; the defaults "0000/00/00" and "9999/99/99" give 0 and 99999999 and cover every
-        ' STRDATE. The text must convert with CInt.
-        mintSTRDATE_F = CInt(Replace(txtinPnl3_F.Text, "/", ""))
-        mintSTRDATE_T = CInt(Replace(txtinPnl3_T.Text, "/", ""))
+        ' STRDATE. An empty box reads as 0 through Val.
+        mintSTRDATE_F = CInt(Val(Replace(txtinPnl3_F.Text, "/", "")))
+        mintSTRDATE_T = CInt(Val(Replace(txtinPnl3_T.Text, "/", "")))
 
         'SQL-MAIN
         mstrSQL_Main = mstrSQL_Main & " SELECT "
@@ -1287,10 +1289,10 @@ Public Class mFrmKIKAMF_OUT
     Private Sub txtinPnl1_F_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl1_F.LostFocus
 
         Dim strCDNM As String = Nothing  'CD名
-        ' The text must convert with CInt. Formatting with "####0" then drops leading zeros, for
+        ' An empty box reads as 0 through Val. Formatting with "####0" then drops leading zeros, for
         ' example "00012" becomes "12".
-        Call fncTENPO_GetNM(CInt(txtinPnl1_F.Text), strCDNM)
-        txtinPnl1_F.Text = Format(CInt(txtinPnl1_F.Text), "####0")
+        Call fncTENPO_GetNM(CInt(Val(txtinPnl1_F.Text)), strCDNM)
+        txtinPnl1_F.Text = Format(CInt(Val(txtinPnl1_F.Text)), "####0")
         lblinPnl1_F.Text = strCDNM
 
 
@@ -1373,8 +1375,8 @@ Public Class mFrmKIKAMF_OUT
 
         Dim int開K As Integer, int終K As Integer
         Dim strCDNM As String = Nothing  'CD名
-        Call fncTENPO_GetNM(CInt(txtinPnl1_T.Text), strCDNM)
-        txtinPnl1_T.Text = Format(CInt(txtinPnl1_T.Text), "####0")
+        Call fncTENPO_GetNM(CInt(Val(txtinPnl1_T.Text)), strCDNM)
+        txtinPnl1_T.Text = Format(CInt(Val(txtinPnl1_T.Text)), "####0")
         lblinPnl1_T.Text = strCDNM
 
 
@@ -1500,13 +1502,13 @@ Public Class mFrmKIKAMF_OUT
         ' The store comes from the from-box, and 2137 uses the to-box. The two are equal whenever
         ' subCobinf has opened the planning code combos.
         Dim int店舗 As Integer = CInt(txtinPnl1_F.Text)
-        Dim int開K As Integer = CInt(txtinPnl2_F.Text)
+        Dim int開K As Integer = CInt(Val(txtinPnl2_F.Text))
         Dim int終K As Integer = 0
 
         Dim strCDNM As String = Nothing  'CD名
 
         Call fncKIKAK_GetNM(int店舗, int開K, int終K, strCDNM)
-        txtinPnl2_F.Text = Format(CInt(txtinPnl2_F.Text), "####0")
+        txtinPnl2_F.Text = Format(CInt(Val(txtinPnl2_F.Text)), "####0")
         lblinPnl2_F.Text = strCDNM
 
     End Sub
@@ -1580,10 +1582,10 @@ Public Class mFrmKIKAMF_OUT
 
         Dim int開K As Integer, int終K As Integer
         Dim int店舗 As Integer = CInt(txtinPnl1_T.Text)
-        Dim int企画 As Integer = CInt(txtinPnl2_T.Text)
+        Dim int企画 As Integer = CInt(Val(txtinPnl2_T.Text))
         Dim strCDNM As String = Nothing  'CD名
         Call fncKIKAK_GetNM(int店舗, int企画, 0, strCDNM)
-        txtinPnl2_T.Text = Format(CInt(txtinPnl2_T.Text), "####0")
+        txtinPnl2_T.Text = Format(CInt(Val(txtinPnl2_T.Text)), "####0")
         lblinPnl2_T.Text = strCDNM
 
 

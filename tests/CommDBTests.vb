@@ -36,13 +36,19 @@ Public Class CommDBTests
     End Sub
 
     <Fact>
-    Public Sub Start_WithoutTheSettingsFile_SaysItCannotStart()
+    Public Sub Start_WithoutTheSettingsFileOrTheDatabase_SaysItCannotStartAndCloses()
         subPrepare(gcstrRows)
         File.Delete(Path.Combine(gstrDir, "SysIni.xml"))
         Dim frm As mFrmKIKAMF_OUT = fncOpen()
         Assert.Equal("プログラム開始できませんでした。強制終了いたします。", glstMsg.First)
         Assert.True(frm.IsDisposed)
         Assert.False(File.Exists(Path.Combine(gstrDir, "SysIni.xml")))
+
+        subPrepare(gcstrRows)
+        File.Delete(Path.Combine(gstrWork, "test.db"))
+        frm = fncOpen()
+        Assert.Equal({"データベースに接続できませんでした。強制終了いたします。"}, glstMsg)
+        Assert.True(frm.IsDisposed)
     End Sub
 
 End Class

@@ -19,6 +19,11 @@ Public Class SearchTests
         frm.txtinPnl3_T.Text = "9999/99/99"
         frm.CntFP.cntFkey_Down_Chk(11)
         Assert.Equal({"2:駅前店:100", "3: :210", "99999:全店対象:500"}, fncGrid(frm))
+        '空の店舗・開始日は 0 から
+        frm.txtinPnl1_F.Text = ""
+        frm.txtinPnl3_F.Text = ""
+        frm.CntFP.cntFkey_Down_Chk(11)
+        Assert.Equal(5, fncGrid(frm).Length)
 
         'コード検索：部分一致と前方一致
         frm.txtinPnl1_F.Text = "1"

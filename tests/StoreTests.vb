@@ -47,6 +47,11 @@ Public Class StoreTests
         frm.txtinPnl1_F.Text = "5"
         subEnterLeave(frm.txtinPnl1_T, "3")
         Assert.Equal({"開始コードが終了コードより大きくなっています。"}, glstMsg)
+
+        '空にして離れると 0 として引き当てる
+        subEnterLeave(frm.txtinPnl1_F, "")
+        subEnterLeave(frm.txtinPnl2_F, "")
+        Assert.Equal("0,,0", String.Join(",", frm.txtinPnl1_F.Text, frm.lblinPnl1_F.Text, frm.txtinPnl2_F.Text))
         frm.Close()
     End Sub
 

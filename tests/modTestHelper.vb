@@ -49,6 +49,8 @@ Friend Module modTestHelper
             mtmrDialog = New Timer With {.Interval = 50}
             AddHandler mtmrDialog.Tick, AddressOf subDialog_Tick
             mtmrDialog.Start()
+            '画面のイベントで起きた例外もメッセージとして残す（例外ダイアログで止まらない）
+            AddHandler Application.ThreadException, Sub(s, e) glstMsg.Add(e.Exception.Message)
         End If
     End Sub
 
