@@ -172,7 +172,7 @@ Public Class RptKIKAMF_Out
         ' the last value shown is the count minus one.
         gcntFP.mcntFPintPbar(0) = mintDitailMax
     End Sub
-    Private Sub Rpt_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub rptKIKAMF_OUT_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         Dim mintCount As Integer = gDBTable.Columns.Count
 
 

@@ -631,7 +631,7 @@ Public Class mFrmKIKAMF_OUT
         NnsTxtSearch.Focus()
     End Sub
 
-    Private Sub rdbKana_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbNm.CheckedChanged
+    Private Sub rdbNm_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbNm.CheckedChanged
         Call pnlCd_Kana_Ctrl()
         'Kanaから遷移時は、カーソルを「NnsTxtSearchへ
         NnsTxtSearch.Focus()
@@ -1011,7 +1011,7 @@ Public Class mFrmKIKAMF_OUT
         Call subOutData_Set()
     End Sub
 
-    Private Sub dgvSIRKRT_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvBody.CellContentClick
+    Private Sub dgvBody_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvBody.CellContentClick
 
         ' A content click on column 0, the TENPO column, selects the row in the same way as a
         ' double click.
@@ -1272,7 +1272,7 @@ Public Class mFrmKIKAMF_OUT
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub cboinPnl1_F_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl1_F.SelectionChangeCommitted
+    Private Sub cboinPnl1_F_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl1_F.SelectionChangeCommitted
         Dim dbrwTENPONM As DataRow
 
         ' SelectedIndex indexes gdtbTENPO directly. This holds only while the combo is bound to
@@ -1286,7 +1286,7 @@ Public Class mFrmKIKAMF_OUT
 
     End Sub
 
-    Private Sub txtinPnl1_F_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl1_F.LostFocus
+    Private Sub txtinPnl1_F_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl1_F.LostFocus
 
         Dim strCDNM As String = Nothing  'CD名
         ' An empty box reads as 0 through Val. Formatting with "####0" then drops leading zeros, for
@@ -1335,7 +1335,7 @@ Public Class mFrmKIKAMF_OUT
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub cboinPnl1_T_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl1_T.SelectionChangeCommitted
+    Private Sub cboinPnl1_T_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl1_T.SelectionChangeCommitted
         Dim dbrwTENPONM As DataRow
         dbrwTENPONM = gdtbTENPO.Rows(cboinPnl1_T.SelectedIndex)
 
@@ -1371,7 +1371,7 @@ Public Class mFrmKIKAMF_OUT
         Call subCobinf()
 
     End Sub
-    Private Sub txtinPnl1_T_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl1_T.LostFocus
+    Private Sub txtinPnl1_T_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl1_T.LostFocus
 
         Dim int開K As Integer, int終K As Integer
         Dim strCDNM As String = Nothing  'CD名
@@ -1486,7 +1486,7 @@ Public Class mFrmKIKAMF_OUT
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub cboinPnl2_F_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl2_F.SelectionChangeCommitted
+    Private Sub cboinPnl2_F_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl2_F.SelectionChangeCommitted
         Dim dbrwKIKAKCDNM As DataRow
 
         dbrwKIKAKCDNM = gdtbKIKAKCD.Rows(cboinPnl2_F.SelectedIndex)
@@ -1497,7 +1497,7 @@ Public Class mFrmKIKAMF_OUT
         txtinPnl2_T.Focus()
 
     End Sub
-    Private Sub txtinPnl2_F_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl2_F.LostFocus
+    Private Sub txtinPnl2_F_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl2_F.LostFocus
 
         ' The store comes from the from-box, and 2137 uses the to-box. The two are equal whenever
         ' subCobinf has opened the planning code combos.
@@ -1543,7 +1543,7 @@ Public Class mFrmKIKAMF_OUT
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub cboinPnl2_T_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl2_T.SelectionChangeCommitted
+    Private Sub cboinPnl2_T_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboinPnl2_T.SelectionChangeCommitted
         Dim dbrwKIKAKCDNM As DataRow
         dbrwKIKAKCDNM = gdtbKIKAKCD.Rows(cboinPnl2_T.SelectedIndex)
 
@@ -1578,7 +1578,7 @@ Public Class mFrmKIKAMF_OUT
 
     End Sub
 
-    Private Sub txtinPnl2_T_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl2_T.LostFocus
+    Private Sub txtinPnl2_T_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl2_T.LostFocus
 
         Dim int開K As Integer, int終K As Integer
         Dim int店舗 As Integer = CInt(txtinPnl1_T.Text)
