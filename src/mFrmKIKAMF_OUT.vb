@@ -397,7 +397,7 @@ Public Class mFrmKIKAMF_OUT
         AddHandler txtinPnl3_F.MouseClick, AddressOf subTextBox_MouseClick
 
         ' The first search runs as soon as the form is shown, with the full default ranges and no
-        ' text filter. The SQL for it is built at 1038.
+        ' text filter. The SQL for it is built by subNewSQL_Set above.
         If fcGet_Exec() = True Then
             Call subChangeState(1)
             dgvBody.Select()
@@ -1499,8 +1499,8 @@ Public Class mFrmKIKAMF_OUT
     End Sub
     Private Sub txtinPnl2_F_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtinPnl2_F.LostFocus
 
-        ' The store comes from the from-box, and 2137 uses the to-box. The two are equal whenever
-        ' subCobinf has opened the planning code combos.
+        ' The store comes from the from-box, and txtinPnl2_T_LostFocus uses the to-box. The two are
+        ' equal whenever subCobinf has opened the planning code combos.
         Dim int店舗 As Integer = CInt(txtinPnl1_F.Text)
         Dim int開K As Integer = CInt(Val(txtinPnl2_F.Text))
         Dim int終K As Integer = 0
