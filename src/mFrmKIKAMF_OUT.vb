@@ -680,7 +680,7 @@ Public Class mFrmKIKAMF_OUT
             'Grid
             dgvBody.Visible = False
 
-            Fkey(3) = False        'F中止
+            Fkey(F中止) = False    'F3 中止
             Fkey(F選択) = False    'F12 選択
 
             ' Checking rdbCd runs pnlCd_Kana_Ctrl, which selects partial match. The next line then
@@ -695,7 +695,7 @@ Public Class mFrmKIKAMF_OUT
             dgvBody.Visible = True
 
             'FKEY
-            Fkey(3) = True        'F中止
+            Fkey(F中止) = True    'F3 中止
             ' F12 is enabled only in mode 0, where the caller expects a selected row back.
             If mintInMode = 0 Then
                 Fkey(F選択) = True    'F12 選択
@@ -706,15 +706,15 @@ Public Class mFrmKIKAMF_OUT
         ' The output keys are inverted against the flag: when mbln有効(0) is False, F5 to F8 are on;
         ' when it is True they are off.
         If mbln有効(0) = False Then
-            Fkey(5) = True        'F5 印刷
-            Fkey(6) = True        'F6 印刷
-            Fkey(7) = True        'F7 ＰＤＦ
-            Fkey(8) = True        'F8 ＣＳＶ
+            Fkey(F印刷) = True        'F5 印刷
+            Fkey(F即印刷) = True        'F6 印刷
+            Fkey(FＰＤＦ) = True        'F7 ＰＤＦ
+            Fkey(FＣＳＶ) = True        'F8 ＣＳＶ
         Else
-            Fkey(5) = False        'F5 印刷
-            Fkey(6) = False        'F6 印刷
-            Fkey(7) = False        'F7 ＰＤＦ
-            Fkey(8) = False        'F8 ＣＳＶ
+            Fkey(F印刷) = False        'F5 印刷
+            Fkey(F即印刷) = False        'F6 印刷
+            Fkey(FＰＤＦ) = False        'F7 ＰＤＦ
+            Fkey(FＣＳＶ) = False        'F8 ＣＳＶ
         End If
 
         Call subFkey_Function()
