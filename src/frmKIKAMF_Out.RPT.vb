@@ -110,7 +110,6 @@ Public Class RptKIKAMF_Out
     ''' the Fields lookup fails.
     ''' </summary>
     Private Sub rptKIKAMF_OUT_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
-        Dim mintCount As Integer = 0
         '***** 変数設定
         'タイトル行
         txtHead.Text = gstrTXT_head
@@ -151,12 +150,12 @@ Public Class RptKIKAMF_Out
         Fields("DATE").Value = Format(Now, "印字日時 : yyyy年MM月dd日 HH:mm:ss")
         ' The header ranges are the text of the form's boxes at the time the report initializes,
         ' copied as typed.
-        Fields("TENPO_S").Value = CType(My.Forms.mFrmKIKAMF_OUT.txtinPnl1_F, System.Windows.Forms.TextBox).Text
-        Fields("TENPO_E").Value = CType(My.Forms.mFrmKIKAMF_OUT.txtinPnl1_T, System.Windows.Forms.TextBox).Text
-        Fields("KIKAKCD_S").Value = CType(My.Forms.mFrmKIKAMF_OUT.txtinPnl2_F, System.Windows.Forms.TextBox).Text
-        Fields("KIKAKCD_E").Value = CType(My.Forms.mFrmKIKAMF_OUT.txtinPnl2_T, System.Windows.Forms.TextBox).Text
-        Fields("STRDATE_S").Value = CType(My.Forms.mFrmKIKAMF_OUT.txtinPnl3_F, System.Windows.Forms.TextBox).Text
-        Fields("STRDATE_E").Value = CType(My.Forms.mFrmKIKAMF_OUT.txtinPnl3_T, System.Windows.Forms.TextBox).Text
+        Fields("TENPO_S").Value = My.Forms.mFrmKIKAMF_OUT.txtinPnl1_F.Text
+        Fields("TENPO_E").Value = My.Forms.mFrmKIKAMF_OUT.txtinPnl1_T.Text
+        Fields("KIKAKCD_S").Value = My.Forms.mFrmKIKAMF_OUT.txtinPnl2_F.Text
+        Fields("KIKAKCD_E").Value = My.Forms.mFrmKIKAMF_OUT.txtinPnl2_T.Text
+        Fields("STRDATE_S").Value = My.Forms.mFrmKIKAMF_OUT.txtinPnl3_F.Text
+        Fields("STRDATE_E").Value = My.Forms.mFrmKIKAMF_OUT.txtinPnl3_T.Text
         ' Captions are picked by index from mudtItemNM. H01 and H02 take entries 2 and 1, and H07
         ' and H08 take entries 9 and 10. The indexes here, not the label names, decide where each
         ' caption appears.
@@ -173,7 +172,6 @@ Public Class RptKIKAMF_Out
         gcntFP.mcntFPintPbar(0) = mintDitailMax
     End Sub
     Private Sub rptKIKAMF_OUT_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-        Dim mintCount As Integer = gDBTable.Columns.Count
 
 
         '***** フィールド設定

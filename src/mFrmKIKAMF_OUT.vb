@@ -126,7 +126,6 @@ Public Class mFrmKIKAMF_OUT
     '=========================================
     '_______________________________________________________
     Private Sub mfrm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim strNowDate As String
 
         '新システムパス取得
         gstrAPL_PATH = System.Windows.Forms.Application.StartupPath
@@ -493,7 +492,6 @@ Public Class mFrmKIKAMF_OUT
     End Sub
 
     Private Sub subNewSQL_Set(ByVal intMaster As Integer)
-        Dim wk_Kensu As Integer
 
         mstrSQL = ""
         mstrSQL_Main = ""
@@ -564,7 +562,6 @@ Public Class mFrmKIKAMF_OUT
     '________________________________________________________________
 
     Private Sub subSearch_Syori()
-        Dim wk_Kensu As Integer
 
 
         mbln有効 = mblnIn有効
@@ -846,10 +843,7 @@ Public Class mFrmKIKAMF_OUT
 
     Private Sub subDataGrid_Set()
         Dim intCol As Integer
-        Dim intIni_S As Integer = 0
-        Dim intIni_E As Integer = 0
         Dim tColText As DataGridViewTextBoxColumn = New DataGridViewTextBoxColumn()
-        Dim btnCol As DataGridViewButtonColumn = New DataGridViewButtonColumn()
 
         '既存の列を削除する
         For intCol = dgvBody.Columns.Count - 1 To 0 Step -1
@@ -1068,7 +1062,6 @@ Public Class mFrmKIKAMF_OUT
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strFileName As String = gobjCommDB.mstrCSV_Write_File_Name
         Dim intStatus As Integer = gobjCommDB.mintCSV_Write_Status
         Select Case intStatus
             Case 0    '書き込み終了（ＣＳＶワーク利用）
@@ -1150,7 +1143,6 @@ Public Class mFrmKIKAMF_OUT
 
         Dim i As Integer = 0
 
-        Dim intBUNSI As Integer
 
         Dim drItem As DataRow
         Dim strOUTbuf As String
@@ -1198,7 +1190,6 @@ Public Class mFrmKIKAMF_OUT
     '  PDFファイル処理
     '======================================================================================
     Private Function subPDFFile_Out() As Integer
-        Dim strFileName As String
         Dim intStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = "アイテム企画マスターＰＤＦ書出し"
@@ -1207,7 +1198,6 @@ Public Class mFrmKIKAMF_OUT
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         ' Status codes: 0 means a path was chosen, 1 cancel, 2 wrong extension; anything else is
         ' treated as an error. The CSV path uses the same codes.
@@ -1233,7 +1223,6 @@ Public Class mFrmKIKAMF_OUT
     ''' <remarks></remarks>
     Private Sub subGetTENPONM()
         Dim dtbColumn() As DataColumn '単項目チェック用
-        Dim strKeyCheck_TENPO As String = ""
 
         ReDim dtbColumn(0) '単項目チェック用
         '------------------------------------------------------------------------------------------------------
@@ -1449,7 +1438,6 @@ Public Class mFrmKIKAMF_OUT
     ''' <remarks></remarks>
     Private Sub subGetKIKAKNM()
         Dim dtbColumn() As DataColumn '単項目チェック用
-        Dim strKeyCheck_TENPO As String = ""
 
         ReDim dtbColumn(0) '単項目チェック用
         '------------------------------------------------------------------------------------------------------
