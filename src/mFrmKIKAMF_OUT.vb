@@ -500,7 +500,7 @@ Public Class mFrmKIKAMF_OUT
         ' array.
         mbln有効 = mblnIn有効
 
-        ' A blank planning from-code is set to "0" so the CInt below does not throw on empty text.
+        ' A blank planning from-code is shown as "0", the value it is read as below.
         If txtinPnl2_F.Text = Nothing Then
             txtinPnl2_F.Text = "0"
         End If
